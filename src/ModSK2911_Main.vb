@@ -222,7 +222,13 @@ Public Module ModSK2911_Main
         gdtbKikakuMain = New DataTable
         gdtbKikakuSub = New DataTable
         gdtbMain = New DataTable
-        Application.Run(New mFrmSK2911)
+        Dim frm As New mFrmSK2911
+        ' Mono ignores Close on a disabled form, and the launcher closes itself once the dialog
+        ' returns; while the dialog is up it is modal, so the launcher takes no input anyway.
+        ' ShowDialog ends when the launcher closes, also when F1 closes it inside the dialog's own
+        ' loop, where Application.Run would wait for a quit message that inner loop takes.
+        frm.Enabled = True
+        frm.ShowDialog()
     End Sub
 
 End Module
