@@ -32,7 +32,16 @@ Public Class Frm特別集計
         Me.Controls.Add(pbr)
     End Sub
 
-    Private Sub Frm特別集計_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    ''' <summary>
+    ''' Shown comes only at the first showing, and the form is shown again for every fetch.
+    ''' </summary>
+    Private Sub Frm特別集計_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Me.Visible Then
+            Me.BeginInvoke(New MethodInvoker(AddressOf sub集計))
+        End If
+    End Sub
+
+    Private Sub sub集計()
         Dim strCD As String
         Dim strSQL As String = ""
 

@@ -86,3 +86,27 @@ Public Module TestEnv
         End Using
     End Sub
 End Module
+
+''' <summary>
+''' A small database: stores 1 and 2 (and 99999, the stock), staff 101 (store 1) and 102 (store 2).
+''' Campaign 10 (store 1, April) targets customers 1-57 of store 1 (staff 101) and 58-77 of store 2
+''' (staff 102). In April customers 1-7 buy with the coupon tender 7 (1 item, 1000), 1-6 again
+''' (2 items, 1000), and 58-62 at store 2 (1 item, 2000). One cash sale at store 1 and one at 99999
+''' have no campaign customer. Campaign 20 (store 2, June) targets customers 58-60.
+''' </summary>
+Public Module TestData
+    Public Sub Seed()
+        Exec("INSERT INTO tenpo_mst VALUES (1, 1, '本店'), (1, 2, '駅前店'), (1, 99999, '本部在庫')")
+        Exec("INSERT INTO tanto_mst VALUES (1, 101, '山田', 1), (1, 102, '佐藤', 2), (1, 42, '田中', 1)")
+        Exec("INSERT INTO sname_mst VALUES (1, 999, 1, '有効年', @p0), (1, 999, 150, '企画クーポン', 7)", 3)
+        Exec("INSERT INTO systm_mst VALUES (1, 4, 20)")
+        Exec("INSERT INTO kokyaku_mst SELECT 1, g, '', CASE WHEN g <= 57 THEN 1 ELSE 2 END, CASE WHEN g <= 57 THEN 101 ELSE 102 END FROM generate_series(1, 77) g")
+        Exec("INSERT INTO kikaku_mst VALUES (1, 10, 1, '春の企画', 20260401, 20260430, 50000, 'ＤＭ'), (1, 20, 2, '夏の企画', 20260601, 20260630, 30000, '')")
+        Exec("INSERT INTO kikaku_tr SELECT 1, 10, g FROM generate_series(1, 77) g")
+        Exec("INSERT INTO kikaku_tr SELECT 1, 20, g FROM generate_series(58, 60) g")
+        Exec("INSERT INTO uriage_tr SELECT 1, 1, 20260410, g, g, 101, 7, 1, 1000 FROM generate_series(1, 7) g")
+        Exec("INSERT INTO uriage_tr SELECT 1, 1, 20260420, 100 + g, g, 101, 7, 2, 1000 FROM generate_series(1, 6) g")
+        Exec("INSERT INTO uriage_tr SELECT 1, 2, 20260415, g, g, 102, 7, 1, 2000 FROM generate_series(58, 62) g")
+        Exec("INSERT INTO uriage_tr VALUES (1, 1, 20260425, 900, 0, 101, 1, 3, 5000), (1, 99999, 20260425, 901, 0, 0, 1, 1, 100)")
+    End Sub
+End Module

@@ -8,25 +8,36 @@ Imports System.Threading
 Public Class Ui
     Public Shared Messages As New List(Of String)
     Public Shared Answer As String = ""
-    Private ReadOnly mSteps As New List(Of KeyValuePair(Of Func(Of Boolean), Action))
+    Private ReadOnly mSteps As New List(Of KeyValuePair(Of Func(Of Form), Action))
+    Private ReadOnly mRunning As New Stack(Of List(Of Form))
     Private mIndex As Integer
     Private mFailure As Exception
     Private mInvoker As Control
     Private ReadOnly mWatch As New Diagnostics.Stopwatch
 
-    Public Function [Then](ByVal cond As Func(Of Boolean), ByVal act As Action) As Ui
-        mSteps.Add(New KeyValuePair(Of Func(Of Boolean), Action)(cond, act))
+    ''' <summary>
+    ''' Waits until the form is on top and no earlier step is still running over it (a step still
+    ''' running inside a form it opened itself lets that form's steps go on), then acts.
+    ''' </summary>
+    Public Function [Then](ByVal target As Func(Of Form), ByVal act As Action) As Ui
+        mSteps.Add(New KeyValuePair(Of Func(Of Form), Action)(target, act))
         Return Me
     End Function
 
-    ''' <summary>Waits for the print-range dialog, then acts.</summary>
     Public Function OnDialog(ByVal act As Action) As Ui
-        Return [Then](Function() OnlyVisible(gFrmプリント範囲), act)
+        Return [Then](Function() gFrmプリント範囲, act)
     End Function
 
-    ''' <summary>Waits for the extraction form, then acts.</summary>
     Public Function OnExtraction(ByVal act As Action) As Ui
-        Return [Then](Function() OnlyVisible(gFrm抽出表示), act)
+        Return [Then](Function() gFrm抽出表示, act)
+    End Function
+
+    Public Function OnForm(Of T As Form)(ByVal act As Action(Of T)) As Ui
+        Return [Then](Function() Application.OpenForms.OfType(Of T)().LastOrDefault(), Sub() act(Application.OpenForms.OfType(Of T)().Last()))
+    End Function
+
+    Private Function fncReady(ByVal frm As Form) As Boolean
+        Return OnlyVisible(frm) AndAlso (mRunning.Count = 0 OrElse Not mRunning.Peek().Contains(frm))
     End Function
 
     ''' <summary>True when frm is shown and no later-opened form of the program stands above it.</summary>
@@ -39,6 +50,12 @@ Public Class Ui
     ''' <summary>Presses a function key on a form's panel (keys 13 to 24 are Shift+F1 to Shift+F12).</summary>
     Public Shared Sub Press(ByVal panel As cntFkeyPanel.cntFkeyPanel, ByVal intKey As Integer)
         panel.cntFkey_Down_Chk(intKey)
+    End Sub
+
+    ''' <summary>Clicks a row of a grid: it becomes the current row and the grid's CellClick runs.</summary>
+    Public Shared Sub ClickRow(ByVal grid As DataGridView, ByVal intRow As Integer)
+        grid.CurrentCell = grid.Rows(intRow).Cells(1)
+        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {New DataGridViewCellEventArgs(1, intRow)})
     End Sub
 
     Public Sub Run()
@@ -74,34 +91,41 @@ Public Class Ui
     End Sub
 
     Private Sub subTick(ByVal sender As Object, ByVal e As EventArgs)
+        ' A step waits a tick after a dialog is answered, so the code that showed it runs on first.
+        Dim blnAnswered As Boolean = False
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             Dim strType As String = f.GetType().Name
             If strType.Contains("MessageBox") Then
                 Messages.Add(fncMessageText(f))
                 f.Close()
-            ElseIf strType.Contains("FileDialog") Then
-                CType(f.AcceptButton, IButtonControl).PerformClick()
-            ElseIf strType.Contains("InputBox") OrElse strType.Contains("InputForm") Then
+                blnAnswered = True
+            ElseIf strType = "DialogForm" AndAlso f.Visible Then
+                f.AcceptButton.PerformClick()
+                blnAnswered = True
+            ElseIf f.GetType() Is GetType(Form) AndAlso f.Visible Then
                 subAnswer(f)
+                blnAnswered = True
             End If
         Next
+        If blnAnswered Then Return
         If mFailure Is Nothing AndAlso mWatch.Elapsed.TotalSeconds > 120 Then
-            mFailure = New TimeoutException("step " & (mIndex + 1) & " was not reached")
+            mFailure = New TimeoutException("step " & (mIndex + 1) & " was not reached; open: " & String.Join(",", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & ":" & f.Visible)) & "; running " & mRunning.Count & "; messages " & String.Join("|", Messages))
         End If
         If mFailure IsNot Nothing Then
             subCloseAll()
             Return
         End If
-        If mIndex < mSteps.Count AndAlso mSteps(mIndex).Key.Invoke() Then
+        If mIndex < mSteps.Count AndAlso fncReady(mSteps(mIndex).Key.Invoke()) Then
             Dim act As Action = mSteps(mIndex).Value
             mIndex += 1
+            mRunning.Push(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList())
             mInvoker.BeginInvoke(New Action(Sub()
                                                 Try
                                                     act()
                                                 Catch ex As Exception
-                                                    mIndex -= 1
-                                                    mFailure = ex
+                                                    If mFailure Is Nothing Then mFailure = ex
                                                 End Try
+                                                mRunning.Pop()
                                             End Sub))
         End If
     End Sub
@@ -127,11 +151,7 @@ Public Class Ui
         For Each c As Control In fncAll(f)
             If TypeOf c Is TextBox Then c.Text = Answer
         Next
-        If f.AcceptButton IsNot Nothing Then
-            f.AcceptButton.PerformClick()
-        Else
-            CType(fncAll(f).First(Function(c) TypeOf c Is Button), Button).PerformClick()
-        End If
+        f.AcceptButton.PerformClick()
     End Sub
 
     Public Shared Function fncAll(ByVal parent As Control) As IEnumerable(Of Control)
