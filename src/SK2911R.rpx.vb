@@ -667,9 +667,9 @@ Public Class RptSK2911_Out
                             dtbTitle.Rows.Add(dtrTitle)
 
                         End If
-                        ' Flag 10 prints the fixed text 自由選択 with no range, and TOFLAG 0 keeps the
-                        ' To part hidden.
-                        If .mintFlag = 10 Or .mintFlag = 10 Then
+                        ' Flag 10 or 11 prints the fixed text 自由選択 with no range, and TOFLAG 0 keeps
+                        ' the To part hidden.
+                        If .mintFlag = 10 Or .mintFlag = 11 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
                             dtrTitle("POSY") = .mintPosY
