@@ -248,12 +248,13 @@ Namespace Frmプリント範囲
         Private Sub sub入力チェック()
             mblnERR_On = False
             For ii As Integer = 1 To 23
-                If ii = 16 Or gudt項目Data Is Nothing Then
+                If ii = 16 Then
                     Continue For
                 End If
-                Dim blnFrom As Boolean = fnc数値(mtxtFrom(ii))
-                Dim blnTo As Boolean = fnc数値(mtxtTo(ii))
-                If blnFrom And blnTo And mtxtFrom(ii).Visible And mtxtTo(ii).Visible Then
+                Dim blnShow As Boolean = (gudt項目Data(ii).mintFlag = 1)
+                Dim blnFrom As Boolean = fnc数値(mtxtFrom(ii), blnShow)
+                Dim blnTo As Boolean = fnc数値(mtxtTo(ii), blnShow And gudt項目Data(ii).mintToTxtFlag = 1)
+                If blnFrom And blnTo And blnShow And gudt項目Data(ii).mintToTxtFlag = 1 Then
                     If CDec(Replace(mtxtFrom(ii).Text, "/", "")) > CDec(Replace(mtxtTo(ii).Text, "/", "")) Then
                         blnFrom = False
                         blnTo = False
@@ -267,9 +268,9 @@ Namespace Frmプリント範囲
             Next
         End Sub
 
-        Private Function fnc数値(ByVal txt As NnsTextBox.NnsTextBox) As Boolean
+        Private Function fnc数値(ByVal txt As NnsTextBox.NnsTextBox, ByVal blnShow As Boolean) As Boolean
             Dim strText As String = Replace(txt.Text, "/", "")
-            Return Not txt.Visible OrElse (strText <> "" AndAlso strText.Trim("0123456789".ToCharArray) = "")
+            Return Not blnShow OrElse (strText <> "" AndAlso strText.Trim("0123456789".ToCharArray) = "")
         End Function
 
         Private Sub subTxt_Enter(ByVal sender As Object, ByVal e As EventArgs)

@@ -18,18 +18,31 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub Empty_store_from_is_an_input_error_that_F12_reports_with_message_17()
+    Public Sub Input_errors_are_marked_and_F12_reports_them_with_message_17()
         TestEnv.Reset() : TestData.Seed()
-        Dim blnErr As Boolean
-        Dim strMsg As String = ""
+        Dim blnErr, blnReversed, blnDate As Boolean
+        Dim strMsg As String = "", strLong As String = ""
         Dim ui As New Ui
         ui.OnDialog(Sub()
-                        gFrmプリント範囲.txt店舗From.Text = ""
-                        blnErr = gFrmプリント範囲.mblnERR_On
+                        With gFrmプリント範囲
+                            .txt店舗From.Text = "1234567"
+                            strLong = .txt店舗From.Text
+                            .txt店舗From.Text = "5"
+                            .txt店舗To.Text = "3"
+                            blnReversed = .mblnERR_On
+                            .txt店舗To.Text = "9"
+                            .txt日付To.Text = "2026/12/31"
+                            blnDate = .mblnERR_On
+                            .txt店舗From.Text = ""
+                            blnErr = .mblnERR_On
+                        End With
                         Ui.Press(gFrmプリント範囲.CntFP, 12)
                         strMsg = gFrmプリント範囲.CntFP.mcntFPstrMsg
                         Ui.Press(gFrmプリント範囲.CntFP, 1)
                     End Sub).Run()
+        Assert.Equal("12345", strLong)
+        Assert.True(blnReversed)
+        Assert.False(blnDate)
         Assert.True(blnErr)
         Assert.Equal("入力内容に誤りがあります。", strMsg)
         Assert.Equal(0, gdtbKikakuMain.Rows.Count)
