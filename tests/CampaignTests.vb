@@ -103,6 +103,25 @@ Public Class CampaignFetchTests
     End Sub
 
     <Fact>
+    Public Sub F8_cancelled_and_refused_overwrite_write_nothing_and_say_so()
+        TestEnv.Reset() : TestData.Seed()
+        Dim strFile As String = Path.Combine(TestEnv.OutDir, "企画回収率表(店舗)_SK2911.csv")
+        File.WriteAllText(strFile, "old")
+        Dim strCancelled As String = "", strRefused As String = ""
+        Dim ui As Ui = Fetch(Sub() Ui.CancelFile = True, 8)
+        ui.OnExtraction(Sub()
+                            strCancelled = gFrm抽出表示.CntFP1.mcntFPstrMsg
+                            Ui.CancelFile = False
+                            Ui.Press(gFrm抽出表示.CntFP1, 8)
+                            strRefused = gFrm抽出表示.CntFP1.mcntFPstrMsg
+                        End Sub)
+        Finish(ui)
+        Assert.Equal("処理を中止しました。", strCancelled)
+        Assert.Equal("ファイルの上書きが許可されませんでした。", strRefused)
+        Assert.Equal("old", File.ReadAllText(strFile))
+    End Sub
+
+    <Fact>
     Public Sub F12_without_a_campaign_in_the_range_shows_message_15()
         TestEnv.Reset() : TestData.Seed()
         Dim ui As New Ui

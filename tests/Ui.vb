@@ -2,12 +2,14 @@ Imports System.Threading
 
 ''' <summary>
 ''' Runs the program's own Sub Main on a UI thread and plays a script of steps inside its message
-''' loops: each step waits for its condition, then acts. Message boxes are read and closed, a save
-''' dialog is accepted with the name the program proposed, and an input box gets Answer.
+''' loops: each step waits for its condition, then acts. Message boxes are read and closed (no to a
+''' yes-or-no question), a save dialog is accepted with the name the program proposed (cancelled
+''' while CancelFile is set), and an input box gets Answer.
 ''' </summary>
 Public Class Ui
     Public Shared Messages As New List(Of String)
     Public Shared Answer As String = ""
+    Public Shared CancelFile As Boolean
     Private ReadOnly mSteps As New List(Of KeyValuePair(Of Func(Of Form), Action))
     Private ReadOnly mRunning As New Stack(Of List(Of Form))
     Private mIndex As Integer
@@ -60,6 +62,7 @@ Public Class Ui
 
     Public Sub Run()
         Messages.Clear()
+        CancelFile = False
         Dim th As New Thread(AddressOf subThread)
         th.SetApartmentState(ApartmentState.STA)
         th.Start()
@@ -100,7 +103,7 @@ Public Class Ui
                 f.Close()
                 blnAnswered = True
             ElseIf strType = "DialogForm" AndAlso f.Visible Then
-                f.AcceptButton.PerformClick()
+                If CancelFile Then f.CancelButton.PerformClick() Else f.AcceptButton.PerformClick()
                 blnAnswered = True
             ElseIf f.GetType() Is GetType(Form) AndAlso f.Visible Then
                 subAnswer(f)
