@@ -69,6 +69,8 @@ Public Class Frm特別集計
             gintOutMax = -1
         End If
         pbr.Value = 2
-        Me.Close()
+        ' Mono ignores Close while another modal form (the extraction form) is still the active
+        ' form; the dialog result ends ShowDialog whichever form is active.
+        Me.DialogResult = DialogResult.OK
     End Sub
 End Class

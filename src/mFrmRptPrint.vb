@@ -39,10 +39,11 @@ Public Class mFrmRptPrint
                     strPrinter = gstrIniプリンター
                 End If
                 rpt.Document.Print(strPrinter)
-                Me.Close()
+                ' As in Frm特別集計: Mono ignores Close while the extraction form is the active form.
+                Me.DialogResult = DialogResult.OK
             Case 3
                 rpt.Document.ExportPdf(gobjCommDB.mstrCSV_Write_File_Name)
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
         End Select
     End Sub
 

@@ -49,6 +49,25 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub F6_and_F7_again_and_again_under_a_window_manager_each_reach_their_result()
+        TestEnv.Reset() : TestData.Seed()
+        Dim wm As Process = TestEnv.StartWindowManager()
+        Try
+            Dim ui As Ui = CampaignFetchTests.Fetch(Sub() Return, 6)
+            For ii As Integer = 1 To 3
+                ui.OnExtraction(Sub() Ui.Press(gFrm抽出表示.CntFP1, 6))
+            Next
+            ui.OnExtraction(Sub() Ui.Press(gFrm抽出表示.CntFP1, 7))
+            CampaignFetchTests.Finish(ui)
+        Finally
+            wm.Kill()
+            wm.WaitForExit()
+        End Try
+        Assert.Equal(4, Directory.GetFiles(Path.Combine(TestEnv.OutDir, "printer"), "PRINTER1_*.pdf").Length)
+        Assert.Single(Directory.GetFiles(TestEnv.OutDir, "*.PDF"))
+    End Sub
+
+    <Fact>
     Public Sub Settings_dialog_stores_the_printer_that_the_next_start_reads()
         TestEnv.Reset() : TestData.Seed()
         Dim ui As New Ui

@@ -46,6 +46,19 @@ Public Module TestEnv
         End Function
     End Class
 
+    ''' <summary>
+    ''' Starts openbox on the test display and returns once it manages windows. A window manager
+    ''' activates each new form some time after it is shown, as on a desktop.
+    ''' </summary>
+    Public Function StartWindowManager() As Process
+        Dim strReady As String = Path.Combine(OutDir, "openbox.ready")
+        Dim p As Process = Process.Start("openbox", "--startup ""touch " & strReady & """")
+        Do Until File.Exists(strReady)
+            Threading.Thread.Sleep(100)
+        Loop
+        Return p
+    End Function
+
     Public Function ReadSettings() As XmlDocument_
         Dim xml As New XmlDocument_
         Dim s As String = File.ReadAllText(SettingsFile, Shift_JIS)
