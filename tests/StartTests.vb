@@ -16,11 +16,13 @@ End Class
 
 Public Class StartErrorTests
     <Fact>
-    Public Sub Broken_screen_definition_gives_message_90()
-        TestEnv.Reset()
+    Public Sub Broken_screen_definition_gives_message_90_and_ends_after_load()
+        TestEnv.Reset(Sub(x) x.Set("Xml担当者", "1"))
         File.WriteAllText(TestEnv.LayoutFile, "<XmlData><Xml名称>", Encoding.GetEncoding("Shift_JIS"))
         Dim ui As New Ui
         ui.Run()
         Assert.Contains("画面定義ファイルが読み込めません。", Ui.Messages)
+        ' FormClosed still writes the settings back
+        Assert.Equal("00001", TestEnv.ReadSettings().Get("Xml担当者"))
     End Sub
 End Class

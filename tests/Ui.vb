@@ -84,11 +84,15 @@ Public Class Ui
         AddHandler timer.Tick, AddressOf subTick
         mWatch.Start()
         timer.Start()
+        ' An exception in an event handler goes to ThreadException, which Mono only prints.
+        Dim onException As Threading.ThreadExceptionEventHandler = Sub(s, e) If mFailure Is Nothing Then mFailure = e.Exception
+        AddHandler Application.ThreadException, onException
         Try
             ModSK2911_Main.Main()
         Catch ex As Exception
             If mFailure Is Nothing Then mFailure = ex
         End Try
+        RemoveHandler Application.ThreadException, onException
         timer.Stop()
         timer.Dispose()
     End Sub
