@@ -145,7 +145,7 @@ Public Class FrmSK2911_抽出表示
     End Sub
 
     Private Sub CntFP1_cntFkey_Down(ByVal e As Integer) Handles CntFP1.cntFkey_Down
-        Dim mFrmRptPrint As mFrmRptPrint = New mFrmRptPrint
+        Dim mFrmRptPrint As mFrmRptPrint
         Dim IntRtn As Integer
 
         '***** 1:戻る *****
@@ -161,7 +161,9 @@ Public Class FrmSK2911_抽出表示
                     ' gintPrintType tells the report form what to produce: 1 for 表示, 2 for 即印字, 3
                     ' for ＰＤＦ.
                     gintPrintType = 1
+                    mFrmRptPrint = New mFrmRptPrint
                     mFrmRptPrint.ShowDialog()
+                    mFrmRptPrint.Dispose()
                     mFrmRptPrint = Nothing
                 End If
             End If
@@ -181,7 +183,9 @@ Public Class FrmSK2911_抽出表示
                     Me.CntFP1.Refresh()
 
                     gintPrintType = 2
+                    mFrmRptPrint = New mFrmRptPrint
                     mFrmRptPrint.ShowDialog()
+                    mFrmRptPrint.Dispose()
                     mFrmRptPrint = Nothing
 
                     With gobjCommDB
@@ -211,7 +215,9 @@ Public Class FrmSK2911_抽出表示
                     ' The report form is opened only when a PDF file was chosen.
                     If IntRtn = 0 Then
                         gintPrintType = 3
+                        mFrmRptPrint = New mFrmRptPrint
                         mFrmRptPrint.ShowDialog()
+                        mFrmRptPrint.Dispose()
                         mFrmRptPrint = Nothing
                     End If
                 Else

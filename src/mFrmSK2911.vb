@@ -1453,6 +1453,7 @@ Partial Public Class mFrmSK2911
                 Case 17
                     FrmSK10210_設定_Get = New FrmSK2911_設定
                     FrmSK10210_設定_Get.ShowDialog()
+                    FrmSK10210_設定_Get.Dispose()
                     FrmSK10210_設定_Get = Nothing
 
                     .CntFP.cntsubFP_Disp(1)
@@ -1495,6 +1496,7 @@ Partial Public Class mFrmSK2911
                     End If
             End Select
         End With
+        frmPrint.Dispose()
         e = 0
     End Sub
 
