@@ -247,7 +247,6 @@ Public Class FrmSK2911_抽出表示
 
     Private Function fnc実行条件チェック() As Boolean
         Dim blnReturn As Boolean = True
-        Dim Data_cnt As Integer = 0
 
         blnReturn = FncFlag_Check()
 
@@ -264,7 +263,6 @@ Public Class FrmSK2911_抽出表示
 
     Private Sub dgv基準企画_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgv基準企画.CellClick
         Dim intCur_RowIndex As Integer = e.RowIndex
-        Dim intCur_ColumnIndex As Integer = e.ColumnIndex
         Dim intSetIndex As Integer = 0
 
         ' A click on the header row gives RowIndex -1, which matches no row and clears every flag.
@@ -286,7 +284,6 @@ Public Class FrmSK2911_抽出表示
 
     Private Sub dgv対比企画_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgv対比企画.CellClick
         Dim intCur_RowIndex As Integer = e.RowIndex
-        Dim intCur_ColumnIndex As Integer = e.ColumnIndex
         Dim intSetIndex As Integer = 0
 
         For intSetIndex = 0 To Me.dgv対比企画.Rows.Count - 1
@@ -426,7 +423,6 @@ Public Class FrmSK2911_抽出表示
     End Function
 
     Private Sub subＣＳＶ書出処理()
-        Dim strNow_File_Name As String
         Dim intCSV_Status As Integer
         ' MSGの設定    
         With gobjCommDB
@@ -454,9 +450,6 @@ Public Class FrmSK2911_抽出表示
 
         ' CSVコモン呼出し
         gobjCommDB.pfcCSV_Write_Main()
-
-        ' ファイル名の取得    
-        strNow_File_Name = gobjCommDB.mstrCSV_Write_File_Name
 
         ' ステータスの設定
         intCSV_Status = gobjCommDB.mintCSV_Write_Status
@@ -659,10 +652,8 @@ Public Class FrmSK2911_抽出表示
     Private Function fncCSV_Write_Item() As Boolean
         Dim intLoop As Integer                   ' ループカウンター
         Dim Record_Cnt As Integer                   ' 件数カウンター
-        Dim blnHit_Flag As Boolean
         Dim recTarget As System.Data.DataRow
         Dim strItemR As String
-        Dim frm As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
 
         Record_Cnt = gdtbMain.Rows.Count
         intLoop = 0
@@ -728,8 +719,6 @@ Public Class FrmSK2911_抽出表示
                 Exit For
             End If
         Next intLoop
-
-        frm = Nothing
 
     End Function
 
@@ -1119,7 +1108,6 @@ Public Class FrmSK2911_抽出表示
     ''' codes as the CSV path, 0 meaning a file was chosen.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strNow_File_Name As String
         Dim intCSV_Status As Integer
 
         ' CSV出力概要の設定   
@@ -1131,9 +1119,6 @@ Public Class FrmSK2911_抽出表示
 
         ' CSVコモン呼出し
         gobjCommDB.pfcCSV_Write_Main()
-
-        ' ファイル名の取得    
-        strNow_File_Name = gobjCommDB.mstrCSV_Write_File_Name
 
         ' ステータスの設定
         intCSV_Status = gobjCommDB.mintCSV_Write_Status

@@ -622,9 +622,7 @@ Partial Public Class mFrmSK2911
     ''' CBool turns "0" into False and any other number into True. Option labels are trimmed, but
     ''' the group caption is not.
     ''' </summary>
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intIndex As Integer
-        intIndex = intI
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
 
         gudtチェックボックス項目Data(intIndex).mintFlag = CInt(strData(1))
         gudtチェックボックス項目Data(intIndex).mstrGbxNm = strData(2)
@@ -674,9 +672,7 @@ Partial Public Class mFrmSK2911
 
     End Sub
 
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intIndex As Integer
-        intIndex = intI
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
 
         gudtラジオボックス項目Data(intIndex).mintFlag = CInt(strData(1))
         gudtラジオボックス項目Data(intIndex).mstrGbxNm = strData(2)
@@ -728,9 +724,7 @@ Partial Public Class mFrmSK2911
     ''' The string needs at least 19 fields (index 18). CLng drops leading zeros, e.g.
     ''' "0000000099999" becomes 99999.
     ''' </summary>
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intIndex As Integer
-        intIndex = intI
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
 
         gudt項目Data(intIndex).mstrName = strData(1)
         gudt項目Data(intIndex).mintFlag = CInt(strData(2))
@@ -750,7 +744,7 @@ Partial Public Class mFrmSK2911
             gudt項目Data(intIndex).mintToTxtFlag = 0
         End If
         ' Only index 16 keeps text: From is stored as is and To is trimmed.
-        If intI = 16 Then
+        If intIndex = 16 Then
             gudt項目Data(intIndex).mstrInitFrom = strData(13)
             gudt項目Data(intIndex).mstrInitTo = strData(14).Trim
         Else
@@ -782,9 +776,7 @@ Partial Public Class mFrmSK2911
         Next intCount
 
     End Sub
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intIndex As Integer
-        intIndex = intI
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
 
         gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm1 = strData(1)
         gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm2 = strData(2)
@@ -1079,9 +1071,6 @@ Partial Public Class mFrmSK2911
         Dim tblKikaku As New DataTable
 
         Dim ii As Integer
-        Dim intCnt As Integer
-        Dim strSELECT_SQL As String
-        Dim ordr As String = " ORDER BY 5 desc ,1,3 "
         Dim drMain As DataRow
         Dim ArCd(0) As Object
 
@@ -1108,7 +1097,6 @@ Partial Public Class mFrmSK2911
 
         End With
 
-        intCnt = 0
         gdtbKikakuMain.Clear()
 
         tblKikaku.Clear()
@@ -1154,7 +1142,6 @@ Partial Public Class mFrmSK2911
                 End If
             End If
 
-            intCnt = 0
             gdtbKikakuSub.Clear()
             Dim drCD0 As DataRow
 
@@ -1441,7 +1428,6 @@ Partial Public Class mFrmSK2911
     ''' forms and 12 runs the search.
     ''' </summary>
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
-        Dim frmPrint As New mFrmRptPrint
         Dim FrmSK10210_設定_Get As FrmSK2911_設定
 
         With gFrmプリント範囲
@@ -1496,7 +1482,6 @@ Partial Public Class mFrmSK2911
                     End If
             End Select
         End With
-        frmPrint.Dispose()
         e = 0
     End Sub
 
