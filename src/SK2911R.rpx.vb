@@ -119,7 +119,7 @@ Public Class RptSK2911_Out
     End Sub
 
 
-    Private Sub RptSK2911_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
+    Private Sub RptSK2911_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
         ' Ends the data after the last row. With an empty gdtbMain the first call ends it, and no
         ' detail prints.

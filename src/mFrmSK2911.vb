@@ -1428,7 +1428,7 @@ Partial Public Class mFrmSK2911
     ''' forms and 12 runs the search.
     ''' </summary>
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
-        Dim FrmSK10210_設定_Get As FrmSK2911_設定
+        Dim FrmSK2911_設定_Get As FrmSK2911_設定
 
         With gFrmプリント範囲
             .CntFP.mcntFPstrMsg = ""
@@ -1437,10 +1437,10 @@ Partial Public Class mFrmSK2911
 
             Select Case e
                 Case 17
-                    FrmSK10210_設定_Get = New FrmSK2911_設定
-                    FrmSK10210_設定_Get.ShowDialog()
-                    FrmSK10210_設定_Get.Dispose()
-                    FrmSK10210_設定_Get = Nothing
+                    FrmSK2911_設定_Get = New FrmSK2911_設定
+                    FrmSK2911_設定_Get.ShowDialog()
+                    FrmSK2911_設定_Get.Dispose()
+                    FrmSK2911_設定_Get = Nothing
 
                     .CntFP.cntsubFP_Disp(1)
 
